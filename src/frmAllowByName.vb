@@ -74,7 +74,7 @@ Public Class frmAllowByName
     Private Sub initCanRun()
         '----------------------------------------------
 
-        GetRunExe(atProgramRun)
+        Module_AllowLockByName.GetRunExe(atProgramRun)
         For Each Node As Node In atProgramRun.Nodes
             Node.CheckBoxVisible = True
         Next
@@ -147,7 +147,7 @@ Public Class frmAllowByName
         For Each treeNode As Node In atProgramRun.Nodes
             If String.Equals(treeNode.Text, fileName, StringComparison.OrdinalIgnoreCase) Then Return False
         Next
-        AddCanRunLivItem(atProgramRun, resolvedPath)
+        Module_AllowLockByName.AddCanRunLivItem(atProgramRun, resolvedPath)
         ' The new node is taken to be the last one, so AddCanRunLivItem must append to the end of
         ' the list.
         Dim addedNode = atProgramRun.Nodes(atProgramRun.Nodes.Count - 1)
@@ -192,9 +192,9 @@ Public Class frmAllowByName
     Private Sub ApplyAllowList()
         ' An empty list is not saved. Removing the last entry calls RestoreAll instead.
         If atProgramRun.Nodes.Count > 0 Then
-            SaveRunExe(atProgramRun)
+            Module_AllowLockByName.SaveRunExe(atProgramRun)
         Else
-            RestoreAll()
+            Module_AllowLockByName.RestoreAll()
         End If
         ' The restart prompt follows every apply, whether the list was saved or restored.
         RefreshSettings.AskToRestartExplorer()

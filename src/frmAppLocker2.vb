@@ -138,13 +138,13 @@ Public Class frmAppLocker2
     Private Sub initRestrictExe()
 
 
-        GetRestrictExe(atRestrictedProgram)
+        Module_Applocker2.GetRestrictExe(atRestrictedProgram)
 
     End Sub
 
 
     Private Sub btnXAddRestrictEXE_Click(sender As Object, e As EventArgs) Handles btnXAddRestrictEXE.Click
-        AddRestrictExeLivItems(atRestrictedProgram, OFDExe)
+        Module_Applocker2.AddRestrictExeLivItems(atRestrictedProgram, OFDExe)
     End Sub
 
     Private Sub btnXRemoveRestrictExe_Click(sender As Object, e As EventArgs) Handles btnXRemoveRestrictExe.Click
@@ -162,11 +162,11 @@ Public Class frmAppLocker2
         ' instead of saving nothing.
         If atRestrictedProgram.Nodes.Count > 0 Then
 
-            DisallowRun = True
+            Module_Applocker2.DisallowRun = True
 
-            SaveRestrictExe(atRestrictedProgram)
+            Module_Applocker2.SaveRestrictExe(atRestrictedProgram)
         Else
-            RestoreRestrictExe()
+            Module_Applocker2.RestoreRestrictExe()
 
         End If
 
@@ -192,7 +192,7 @@ Public Class frmAppLocker2
 
     Private Sub initCanRun()
 
-        GetRunExe(atProgramRun)
+        Module_Applocker2.GetRunExe(atProgramRun)
 
     End Sub
 
@@ -205,7 +205,7 @@ Public Class frmAppLocker2
 
         If OFDExe.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-            AddCanRunLivItem(atProgramRun, OFDExe.FileName)
+            Module_Applocker2.AddCanRunLivItem(atProgramRun, OFDExe.FileName)
 
         End If
 
@@ -224,11 +224,11 @@ Public Class frmAppLocker2
         ' Unlike the restrict list, DisallowRun is not set here; an empty list calls RestoreAll.
         If atProgramRun.Nodes.Count > 0 Then
 
-            SaveRunExe(atProgramRun)
+            Module_Applocker2.SaveRunExe(atProgramRun)
 
         Else
 
-            RestoreAll()
+            Module_Applocker2.RestoreAll()
 
         End If
 
