@@ -77,8 +77,6 @@ Namespace DevComponents.AdvTree
 
         Protected Overrides Sub OnColumnWidthChanged(e As ColumnWidthChangedEventArgs)
             MyBase.OnColumnWidthChanged(e)
-            Dim column = TryCast(Columns(e.ColumnIndex), ColumnHeader)
-            If column IsNot Nothing AndAlso column.Visible Then column.Width.Take(Columns(e.ColumnIndex).Width)
             RaiseEvent ColumnResized(Me, EventArgs.Empty)
         End Sub
 
@@ -193,62 +191,54 @@ Namespace DevComponents.AdvTree
     Public Class ColumnHeader
         Inherits System.Windows.Forms.ColumnHeader
 
-        Private visibleValue As Boolean = True
+        Private hiddenFrom As ListView
+        Private hiddenAt As Integer
 
         Public Sub New()
-            Width = New ColumnWidth(Me, MyBase.Width)
+            Width = New ColumnWidth(Me)
         End Sub
 
         Public Shadows ReadOnly Property Width As ColumnWidth
 
         ''' <summary>
-        ''' A hidden column keeps its place, with no width, so every cell stays under its column.
+        ''' A hidden column leaves the list, and comes back at its place when shown again.
         ''' </summary>
         Public Property Visible As Boolean
             Get
-                Return visibleValue
+                Return hiddenFrom Is Nothing
             End Get
             Set(value As Boolean)
-                visibleValue = value
-                ShowWidth()
+                If value AndAlso hiddenFrom IsNot Nothing Then
+                    hiddenFrom.Columns.Insert(hiddenAt, Me)
+                    hiddenFrom = Nothing
+                ElseIf Not value AndAlso ListView IsNot Nothing Then
+                    hiddenFrom = ListView
+                    hiddenAt = Index
+                    hiddenFrom.Columns.Remove(Me)
+                End If
             End Set
         End Property
 
         Public Shadows Sub AutoSize()
             AutoResize(ColumnHeaderAutoResizeStyle.ColumnContent)
         End Sub
-
-        Friend Sub ShowWidth()
-            Dim shown As Integer = If(visibleValue, Width.Absolute, 0)
-            If MyBase.Width <> shown Then MyBase.Width = shown
-        End Sub
     End Class
 
     Public Class ColumnWidth
-        Private ReadOnly column As ColumnHeader
-        Private absoluteValue As Integer
+        Private ReadOnly column As System.Windows.Forms.ColumnHeader
 
-        Friend Sub New(column As ColumnHeader, width As Integer)
+        Friend Sub New(column As System.Windows.Forms.ColumnHeader)
             Me.column = column
-            absoluteValue = width
         End Sub
 
         Public Property Absolute As Integer
             Get
-                Return absoluteValue
+                Return column.Width
             End Get
             Set(value As Integer)
-                absoluteValue = value
-                column.ShowWidth()
+                column.Width = value
             End Set
         End Property
-
-        ''' <summary>
-        ''' Takes the width the user dragged the column to.
-        ''' </summary>
-        Friend Sub Take(width As Integer)
-            absoluteValue = width
-        End Sub
     End Class
 
     Public Class NodeConnector

@@ -15,7 +15,7 @@ Namespace WMPCL
                                               Optional initialDelay As Integer = 500, Optional font As Font = Nothing,
                                               Optional color As eTooltipColor = eTooltipColor.Default, Optional margin As Integer = 2,
                                               Optional maxWidth As Integer = 180, Optional tag As Object = Nothing)
-            If Not tips.ContainsKey(control) Then tips(control) = New ToolTip
+            If Not tips.ContainsKey(control) Then tips(control) = New ToolTip With {.ShowAlways = True}
             tips(control).InitialDelay = initialDelay
             tips(control).ToolTipTitle = headerText
             tips(control).SetToolTip(control, bodyText)
