@@ -257,9 +257,9 @@ Module Module_HashLocker
                 rk.SetValue("HashAlg", HashAlgMD5, RegistryValueKind.DWord)
                 ' Written as a QWord so sizes above 4 GB fit.
                 rk.SetValue("ItemSize", CLng(fileSize), RegistryValueKind.QWord)
-                rk.SetValue("SaferFlags", If(String.IsNullOrWhiteSpace(friendlyName), "", friendlyName), RegistryValueKind.String)
-                rk.SetValue("Description", 0, RegistryValueKind.DWord)
-                rk.SetValue("FriendlyName", "", RegistryValueKind.String)
+                rk.SetValue("FriendlyName", If(String.IsNullOrWhiteSpace(friendlyName), "", friendlyName), RegistryValueKind.String)
+                rk.SetValue("SaferFlags", 0, RegistryValueKind.DWord)
+                rk.SetValue("Description", "", RegistryValueKind.String)
                 ' Stored as a FILETIME in UTC ticks.
                 rk.SetValue("LastModified", DateTime.UtcNow.ToFileTimeUtc(), RegistryValueKind.QWord)
             End Using

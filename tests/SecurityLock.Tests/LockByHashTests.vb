@@ -32,6 +32,7 @@ Public Class LockByHashTests
         Assert.That(rules.Length, [Is].EqualTo(2))
         Dim ruleData = rules.Select(Function(r) Registry.LocalMachine.OpenSubKey(HashesPath & "\" & r & "\sha256").GetValue("ItemData")).ToList()
         Assert.That(ruleData, Has.Some.EqualTo(SHA256.Create().ComputeHash(IO.File.ReadAllBytes(first))))
+        Assert.That(rules.Select(Function(r) Registry.LocalMachine.OpenSubKey(HashesPath & "\" & r).GetValue("FriendlyName")), [Is].EquivalentTo({"one.exe", "two.exe"}))
 
         screen = Reopen(Of frmLockByHash)(Function(m) m.biLockerByHash)
         Assert.That(screen.atHashList.Nodes.Count, [Is].EqualTo(2))
