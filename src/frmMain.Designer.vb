@@ -37,6 +37,7 @@ Partial Class frmMain
         Me.tsEntries.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
         Me.tsEntries.Location = New System.Drawing.Point(0, 0)
         Me.tsEntries.Name = "tsEntries"
+        Me.tsEntries.ShowItemToolTips = False
         Me.tsEntries.Size = New System.Drawing.Size(140, 575)
         Me.tsEntries.TabIndex = 0
         '
