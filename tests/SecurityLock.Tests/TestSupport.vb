@@ -96,7 +96,10 @@ Public MustInherit Class ScreenTest
 
     Protected Shared Sub ClearRegistry()
         Registry.CurrentUser.DeleteSubKeyTree(Module_Main.configKeyName, False)
-        Registry.CurrentUser.DeleteSubKeyTree(WMPCL.RegistryPath.RegPolicies_Explorer, False)
+        Using explorer As RegistryKey = Registry.CurrentUser.OpenSubKey(WMPCL.RegistryPath.RegPolicies_Explorer, True)
+            explorer?.DeleteValue(WMPCL.RegistryPath.RGV_Explorer_Rk, False)
+            explorer?.DeleteSubKeyTree(WMPCL.RegistryPath.RGV_Explorer_Rk, False)
+        End Using
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Policies\Microsoft\Windows\Safer", False)
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Policies\Microsoft\SystemCertificates\Disallowed", False)
     End Sub
