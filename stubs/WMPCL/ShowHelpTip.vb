@@ -5,6 +5,7 @@ Namespace WMPCL
 
     Public Class ShowHelpTip
         Private Shared ReadOnly tips As New Dictionary(Of Control, ToolTip)
+        Private Shared ReadOnly toastTag As New Object
 
         ''' <summary>
         ''' Shows bodyText under the title headerText while the mouse rests on the control.
@@ -22,13 +23,15 @@ Namespace WMPCL
         End Sub
 
         ''' <summary>
-        ''' A short message over the middle of owner that goes away by itself after duration milliseconds.
+        ''' A short message over the middle of owner that goes away by itself after duration milliseconds;
+        ''' one shown while another is still there comes below it.
         ''' </summary>
         Public Shared Sub ToastNotification(owner As Control, text As String, duration As Integer, position As eToastPosition)
-            Dim toast As New Label With {.Text = text, .AutoSize = True, .Padding = New Padding(12),
+            Dim below As Integer = owner.Controls.OfType(Of Label)().Where(Function(l) l.Tag Is toastTag).Sum(Function(l) l.Height + 4)
+            Dim toast As New Label With {.Text = text, .AutoSize = True, .Padding = New Padding(12), .Tag = toastTag,
                                          .BackColor = Color.FromArgb(64, 64, 64), .ForeColor = Color.White}
             owner.Controls.Add(toast)
-            toast.Location = New Point((owner.ClientSize.Width - toast.Width) \ 2, (owner.ClientSize.Height - toast.Height) \ 2)
+            toast.Location = New Point((owner.ClientSize.Width - toast.Width) \ 2, (owner.ClientSize.Height - toast.Height) \ 2 + below)
             toast.BringToFront()
             Dim timer As New Timer With {.Interval = duration}
             AddHandler timer.Tick, Sub()
