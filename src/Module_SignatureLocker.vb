@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 
 Module Module_SignatureLocker
 
-    Private Const SignatureBlockSubKey As String = "DisallowRunBySignature"
+    Private Const SignatureBlockKeyName As String = Module_Main.configKeyName & "\DisallowRunBySignature"
 
     ' ==================== Machine Policy Paths ====================
     Private Const SaferCodeIdentifiersPath As String = "SOFTWARE\Policies\Microsoft\Windows\Safer\CodeIdentifiers"
@@ -111,7 +111,7 @@ Module Module_SignatureLocker
     Public Sub GetSignatureBlockList(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree)
         Try
             AdvTreeName.Nodes.Clear()
-            rk = Registry.CurrentUser.OpenSubKey(Module_Main.configKeyName & "\" & SignatureBlockSubKey, False)
+            rk = Registry.CurrentUser.OpenSubKey(SignatureBlockKeyName, False)
             If rk Is Nothing Then Exit Sub
 
             For Each key As String In rk.GetValueNames()
@@ -154,13 +154,11 @@ Module Module_SignatureLocker
     ''' </summary>
     Public Sub SaveSignatureBlockList(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree, ByRef isAdmin As Boolean)
         Try
-            Dim keyName As String = Module_Main.configKeyName & "\" & SignatureBlockSubKey
-
             ' Machine entries are removed before the user list, which is their only record.
-            RemoveOurCertificatesFromPolicy(keyName)
-            WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, keyName)
+            RemoveOurCertificatesFromPolicy()
+            WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, SignatureBlockKeyName)
 
-            rk = Registry.CurrentUser.CreateSubKey(keyName)
+            rk = Registry.CurrentUser.CreateSubKey(SignatureBlockKeyName)
             isAdmin = True
             Dim index As Integer = 1
             For Each n As DevComponents.AdvTree.Node In AdvTreeName.Nodes
@@ -201,9 +199,9 @@ Module Module_SignatureLocker
         End Try
     End Function
 
-    Private Sub RemoveOurCertificatesFromPolicy(ByVal keyPath As String)
+    Private Sub RemoveOurCertificatesFromPolicy()
         Try
-            Using rk As RegistryKey = Registry.CurrentUser.OpenSubKey(keyPath, False)
+            Using rk As RegistryKey = Registry.CurrentUser.OpenSubKey(SignatureBlockKeyName, False)
                 If rk Is Nothing Then Return
                 For Each valName As String In rk.GetValueNames()
                     Dim thumbprint As String = TryCast(rk.GetValue(valName), String)?.Split("|"c)(0)
@@ -222,8 +220,7 @@ Module Module_SignatureLocker
     ''' Removes the machine entries and the stored list.
     ''' </summary>
     Public Sub RestoreSignatureBlockList()
-        Dim keyName As String = Module_Main.configKeyName & "\" & SignatureBlockSubKey
-        RemoveOurCertificatesFromPolicy(keyName)
-        WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, keyName)
+        RemoveOurCertificatesFromPolicy()
+        WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, SignatureBlockKeyName)
     End Sub
 End Module
