@@ -155,8 +155,7 @@ Module Module_SignatureLocker
     Public Sub SaveSignatureBlockList(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree, ByRef isAdmin As Boolean)
         Try
             ' Machine entries are removed before the user list, which is their only record.
-            RemoveOurCertificatesFromPolicy()
-            WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, SignatureBlockKeyName)
+            RestoreSignatureBlockList()
 
             rk = Registry.CurrentUser.CreateSubKey(SignatureBlockKeyName)
             isAdmin = True
