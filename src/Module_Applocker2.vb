@@ -25,7 +25,7 @@ Module Module_Applocker2
         Try
             ' Each value name is a path and its data is a file name. Values where either one is
             ' empty are skipped.
-            rk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\RestrictRun")
+            rk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\DisallowRun")
             If rk IsNot Nothing Then
                 With AdvTreeName
                     Dim rkvs() As String = rk.GetValueNames
@@ -47,6 +47,7 @@ Module Module_Applocker2
                         End If
                     Next
                 End With
+                rk.Close()
             End If
         Catch ex As Exception
         End Try
@@ -59,7 +60,7 @@ Module Module_Applocker2
             Dim lang2 As String = "*.*"
             If W10MPCL.MultiLanguage.CurrentLanguage <> W10MPCL.MultiLanguage.LanguageType.English.ToString Then
                 W10MPCL.MultiLanguage.StringUpdateLangText(lang1, 1508)
-                W10MPCL.MultiLanguage.StringUpdateLangText(lang2, 13)
+                W10MPCL.MultiLanguage.StringUpdateLangText(lang1, 13)
             End If
             OFDName.Filter = lang1 & "|" & lang2
             If OFDName.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -93,7 +94,7 @@ Module Module_Applocker2
     '----------------Save---------->
     Public Sub SaveRestrictExe(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree)
         Try
-            Dim rktmp As String = "Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\RestrictRun"
+            Dim rktmp As String = "Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\DisallowRun"
             ' The key is deleted and created again so that entries removed from the tree are
             ' removed from the registry too. A missing key is not an error.
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(rktmp, False)
@@ -108,6 +109,7 @@ Module Module_Applocker2
                         rk.SetValue(nd.Cells(1).Text, nd.Text)
                     Next
                 End With
+                rk.Close()
             End If
         Catch ex As Exception
         End Try
@@ -122,7 +124,7 @@ Module Module_Applocker2
     ''' off.
     ''' </summary>
     Public Sub RestoreRestrictExe()
-        Dim rktmp As String = "Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\RestrictRun"
+        Dim rktmp As String = "Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\DisallowRun"
         Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(rktmp, False)
         DisallowRun = False
     End Sub
@@ -138,10 +140,11 @@ Module Module_Applocker2
             ' not an error.
             rk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer", True)
             If rk IsNot Nothing Then
-                ' Removes both the RestrictRun value set by SaveRunExe and the RestrictRun subkey
-                ' written by SaveRestrictExe.
+                ' Removes both the RestrictRun value and the RestrictRun subkey written by
+                ' SaveRunExe.
                 rk.DeleteValue("RestrictRun", False)
                 rk.DeleteSubKeyTree("RestrictRun", False)
+                rk.Close()
             End If
 
         Catch ex As Exception
@@ -159,7 +162,7 @@ Module Module_Applocker2
         Try
             ' This list is laid out the other way round: the value name is the number and the data
             ' is the file name. SaveRunExe numbers the entries again and ignores the loaded names.
-            rk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\AllowedApplications")
+            rk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\RestrictRun")
             If rk IsNot Nothing Then
                 With AdvTreeName
                     Dim rkvs() As String = rk.GetValueNames
@@ -176,6 +179,7 @@ Module Module_Applocker2
                         End If
                     Next
                 End With
+                rk.Close()
             End If
         Catch ex As Exception
         End Try
@@ -208,7 +212,7 @@ Module Module_Applocker2
     Public Sub SaveRunExe(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree)
         Try
             Dim rkai As Boolean = False
-            Dim rktmp As String = "Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\AllowedApplications"
+            Dim rktmp As String = "Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\RestrictRun"
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(rktmp, False)
             Application.DoEvents()
             rk = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(rktmp)
@@ -235,9 +239,10 @@ Module Module_Applocker2
                         Next
                     End If
                     ' This turns the allow list on by setting the RestrictRun value beside the
-                    ' AllowedApplications key. RestoreAll deletes this value again.
+                    ' RestrictRun key. RestoreAll deletes this value again.
                     W10MPCL.OperateRegistry.REG_DWORD_SetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\Policies\Explorer", "RestrictRun", 1, -2)
                 End With
+                rk.Close()
             End If
         Catch ex As Exception
         End Try

@@ -201,7 +201,7 @@ Public Class frmAppLocker2
         ' The dialog starts in Program Files on every add.
         OFDExe.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
 
-        OFDExe.Filter = str3 + "Program.exe|*.exe|All files|*.*"
+        OFDExe.Filter = str3 + "|Program.exe|*.exe|All files|*.*"
 
         If OFDExe.ShowDialog = Windows.Forms.DialogResult.OK Then
 

@@ -100,4 +100,21 @@ Public Class AllowByNameTests
         screen = Reopen(Of frmAllowByName)(Function(m) m.biAllowByName)
         Assert.That(screen.chProgramRunName.Width.Absolute, [Is].EqualTo(321))
     End Sub
+
+    <Test>
+    Public Sub TheOlderScreenSavesItsAllowListWhereRestrictRunReadsItAndItsBlockListWhereDisallowRunDoes()
+        Dim screen As New frmAppLocker2 With {.MdiParent = Main}
+        screen.Show()
+        Dialogs.Answer("Open", NewFile("allowed.exe"))
+        screen.btnXAddRunExe.PerformClick()
+        Dialogs.Answer("No")
+        screen.btnXSaveRunExe.PerformClick()
+        Dialogs.Answer("Open", NewFile("blocked.exe"))
+        screen.btnXAddRestrictEXE.PerformClick()
+        Dialogs.Answer("No")
+        screen.btnXSaveRestrictExe.PerformClick()
+
+        Assert.That(ValuesOf(Registry.CurrentUser, RegistryPath.RegPolicies_Explorer & "\RestrictRun"), [Is].EquivalentTo({ownExe, "allowed.exe"}))
+        Assert.That(ValuesOf(Registry.CurrentUser, RegistryPath.RegPolicies_Explorer & "\DisallowRun"), [Is].EqualTo({"blocked.exe"}))
+    End Sub
 End Class

@@ -14,6 +14,8 @@ Public MustInherit Class ScreenTest
         ClearRegistry()
         Folder = Path.Combine(Path.GetTempPath(), "SecurityLockTests", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Folder)
+        ' Mono's file dialog opens on the Desktop when the folder it showed last (an earlier test's) is gone.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Main = New frmMain()
         Main.Show()
     End Sub
@@ -99,6 +101,8 @@ Public MustInherit Class ScreenTest
         Using explorer As RegistryKey = Registry.CurrentUser.OpenSubKey(WMPCL.RegistryPath.RegPolicies_Explorer, True)
             explorer?.DeleteValue(WMPCL.RegistryPath.RGV_Explorer_Rk, False)
             explorer?.DeleteSubKeyTree(WMPCL.RegistryPath.RGV_Explorer_Rk, False)
+            explorer?.DeleteValue("DisallowRun", False)
+            explorer?.DeleteSubKeyTree("DisallowRun", False)
         End Using
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Policies\Microsoft\Windows\Safer", False)
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Policies\Microsoft\SystemCertificates\Disallowed", False)
