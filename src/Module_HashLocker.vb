@@ -153,6 +153,7 @@ Module Module_HashLocker
                 Call WMPCL.FormSetting.SetAdvTreeNodeHeightFromContext(NewNode)
                 Dim nodeindex As Integer = AdvTreeName.Nodes.Add(NewNode)
             Next
+            rk.Close()
         Catch
         End Try
     End Sub
@@ -214,6 +215,7 @@ Module Module_HashLocker
                 rk.SetValue(index.ToString(), data)
                 index += 1
             Next
+            rk.Close()
             Return True
         Catch
             Return False

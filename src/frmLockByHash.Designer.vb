@@ -91,7 +91,7 @@ Partial Class frmLockByHash
         '
         'OFDExe
         '
-        Me.OFDExe.Filter = """*.exe|*.exe|*.lnk|*.lnk""|*.*|*.*"
+        Me.OFDExe.Filter = "*.exe|*.exe|*.lnk|*.lnk|*.*|*.*"
         Me.OFDExe.Title = "Open"
         '
         'Panel1

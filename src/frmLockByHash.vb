@@ -111,17 +111,17 @@ Public Class frmLockByHash
                 If String.IsNullOrWhiteSpace(inputPath) Then Continue For
                 If Not File.Exists(inputPath) Then Continue For
 
-                ' Prevent adding the current application to the list
-                If String.Equals(Path.GetFileName(inputPath), selfExe, StringComparison.OrdinalIgnoreCase) Then
-                    MessageBox.Show(strMsgCantAddSelf, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Continue For
-                End If
-
                 ' Resolve .lnk to .exe path
                 Dim exePath As String = Module_HashLocker.ResolveToExePath(inputPath)
                 ' A shortcut is resolved to its target. If it does not resolve to an existing
                 ' file, it is skipped without a message.
                 If String.IsNullOrEmpty(exePath) OrElse Not File.Exists(exePath) Then Continue For
+
+                ' Prevent adding the current application to the list, a shortcut to it included
+                If String.Equals(Path.GetFileName(exePath), selfExe, StringComparison.OrdinalIgnoreCase) Then
+                    MessageBox.Show(strMsgCantAddSelf, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Continue For
+                End If
 
                 ' Compute hashes and size (on the resolved .exe path)
                 Dim sha256 As String = Module_HashLocker.ComputeFileSHA256(exePath)
@@ -143,7 +143,7 @@ Public Class frmLockByHash
                 ' skipped, there is no save and no toast.
                 Dim success As Boolean = Module_HashLocker.SaveHashBlockList(atHashList)
                 SetControlStatus()
-                ShowHelpTip.ToastNotification(Me, strMsgAddSuccess, 5000, DevComponents.DotNetBar.eToastPosition.MiddleCenter)
+                If success Then ShowHelpTip.ToastNotification(Me, strMsgAddSuccess, 5000, DevComponents.DotNetBar.eToastPosition.MiddleCenter)
             End If
         End If
     End Sub
@@ -173,7 +173,7 @@ Public Class frmLockByHash
             Dim success As Boolean = Module_HashLocker.SaveHashBlockList(atHashList)
 
             SetControlStatus()
-            ShowHelpTip.ToastNotification(Me, strMsgAddSuccess, 5000, DevComponents.DotNetBar.eToastPosition.MiddleCenter)
+            If success Then ShowHelpTip.ToastNotification(Me, strMsgAddSuccess, 5000, DevComponents.DotNetBar.eToastPosition.MiddleCenter)
         End If
     End Sub
 
@@ -246,12 +246,12 @@ Public Class frmLockByHash
             If Not (String.Equals(ext, ".exe", StringComparison.OrdinalIgnoreCase) OrElse
                     String.Equals(ext, ".lnk", StringComparison.OrdinalIgnoreCase)) Then Continue For
 
-            ' Prevent adding the current application to the list
-            If String.Equals(Path.GetFileName(inputPath), selfExe, StringComparison.OrdinalIgnoreCase) Then Continue For
-
             ' Resolve .lnk to .exe path
             Dim exePath As String = Module_HashLocker.ResolveToExePath(inputPath)
             If String.IsNullOrEmpty(exePath) OrElse Not File.Exists(exePath) Then Continue For
+
+            ' Prevent adding the current application to the list, a shortcut to it included
+            If String.Equals(Path.GetFileName(exePath), selfExe, StringComparison.OrdinalIgnoreCase) Then Continue For
 
             ' Compute hashes and size (on the resolved .exe path)
             Dim sha256 As String = Module_HashLocker.ComputeFileSHA256(exePath)
@@ -268,9 +268,9 @@ Public Class frmLockByHash
 
         ' Save to config file
         If addedCount > 0 Then
-            Module_HashLocker.SaveHashBlockList(atHashList)
+            Dim success As Boolean = Module_HashLocker.SaveHashBlockList(atHashList)
             SetControlStatus()
-            ShowHelpTip.ToastNotification(Me, strMsgAddSuccess, 5000, DevComponents.DotNetBar.eToastPosition.MiddleCenter)
+            If success Then ShowHelpTip.ToastNotification(Me, strMsgAddSuccess, 5000, DevComponents.DotNetBar.eToastPosition.MiddleCenter)
         End If
     End Sub
 

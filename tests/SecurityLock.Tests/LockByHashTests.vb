@@ -40,9 +40,11 @@ Public Class LockByHashTests
     End Sub
 
     <Test>
-    Public Sub TheProgramsOwnExeIsRefusedWithAMessage()
+    Public Sub TheProgramsOwnExeAndAShortcutToItAreRefusedWithAMessage()
         Dim screen = Open(Of frmLockByHash)(Main.biLockerByHash)
-        Dialogs.Answer("Open", NewFile(Path.GetFileName(Application.ExecutablePath)))
+        Dim ownExe = NewFile(Path.GetFileName(Application.ExecutablePath))
+        Dialogs.Answer("Open", $"""{ownExe}"" ""{NewShortcut("own.lnk", ownExe)}""")
+        Dialogs.Answer("OK")
         Dialogs.Answer("OK")
         screen.btnXAdd.PerformClick()
 
@@ -72,7 +74,7 @@ Public Class LockByHashTests
     Public Sub EachSaveReplacesTheRulesOfTheLastAndRemovingTheLastEntryRestores()
         Dim one = NewFile("one.exe"), two = NewFile("two.exe")
         Dim screen = Open(Of frmLockByHash)(Main.biLockerByHash)
-        Drop(screen.atHashList, one, NewFile("notes.txt"), Folder)
+        Drop(screen.atHashList, one, NewFile("notes.txt"), Folder, NewShortcut("own.lnk", NewFile(Path.GetFileName(Application.ExecutablePath))))
         Drop(screen.atHashList, NewShortcut("two.lnk", two), one)
         Assert.That(Rows(screen).Select(Function(r) r.Split(" "c)(0)), [Is].EqualTo({"one.exe", "two.exe"}))
         Assert.That(SubKeysOf(Registry.LocalMachine, HashesPath).Length, [Is].EqualTo(2))
