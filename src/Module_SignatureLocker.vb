@@ -124,6 +124,7 @@ Module Module_SignatureLocker
                 If parts.Length < 4 Then Continue For
                 AddSignatureListItem(AdvTreeName, parts(0), parts(3), parts(1), Convert.FromBase64String(parts(2)))
             Next
+            rk.Close()
         Catch
         End Try
     End Sub
@@ -168,6 +169,7 @@ Module Module_SignatureLocker
                 rk.SetValue(index.ToString(), entry.Thumbprint & "|" & entry.FilePath & "|" & Convert.ToBase64String(entry.CertData) & "|" & entry.Subject)
                 index += 1
             Next
+            rk.Close()
         Catch
         End Try
     End Sub

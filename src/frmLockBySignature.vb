@@ -87,10 +87,10 @@ Public Class frmLockBySignature
             For Each filePath In OFDExe.FileNames
                 If String.IsNullOrWhiteSpace(filePath) Then Continue For
                 If Not File.Exists(filePath) Then Continue For
-                ' Only .cer, .crt and .der take the certificate path; every other choice,
+                ' Only .cer, .crt, .der and .p7b take the certificate path; every other choice,
                 ' shortcuts and all-files picks included, is read as a signed program.
                 Select Case Path.GetExtension(filePath).ToLowerInvariant()
-                    Case ".cer", ".crt", ".der"
+                    Case ".cer", ".crt", ".der", ".p7b"
                         nAddedCount += AddFromCertificateFile(filePath)
                     Case Else
                         ' 若是捷徑或執行檔，存取所有簽署者
@@ -117,15 +117,6 @@ Public Class frmLockBySignature
 
     ' 回傳加入的憑證數量（成功取得並加入的憑證，失敗回傳 0）
     Private Function AddFromExecutableFile(ByVal filePath As String) As Integer
-        ' 如果選到 Diamond 自己的執行檔就拒絕，因為之後資訊匯入會改變檔案內容，導致數位簽章失效
-        Dim selfFileName As String = Path.GetFileName(Application.ExecutablePath)
-        ' Compared by file name only, ignoring case and folder, so any file named like this
-        ' program is refused, wherever it lives.
-        If String.Equals(Path.GetFileName(filePath), selfFileName, StringComparison.OrdinalIgnoreCase) Then
-            Dim rr = MessageBox.Show(strMsgCantAddSelf, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            Return 0
-        End If
-
         Dim exePath As String = ResolveToExePath(filePath)
         ' A shortcut that does not resolve to a program is reported as unsigned.
         If String.IsNullOrEmpty(exePath) Then
@@ -135,6 +126,15 @@ Public Class frmLockBySignature
 
         If Not File.Exists(exePath) Then
             Dim rr = MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return 0
+        End If
+
+        ' 如果選到 Diamond 自己的執行檔就拒絕，因為之後資訊匯入會改變檔案內容，導致數位簽章失效
+        Dim selfFileName As String = Path.GetFileName(Application.ExecutablePath)
+        ' Compared by file name only, ignoring case and folder, so any file named like this
+        ' program, or a shortcut to it, is refused, wherever it lives.
+        If String.Equals(Path.GetFileName(exePath), selfFileName, StringComparison.OrdinalIgnoreCase) Then
+            Dim rr = MessageBox.Show(strMsgCantAddSelf, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return 0
         End If
 
@@ -160,7 +160,15 @@ Public Class frmLockBySignature
     ' 回傳加入的憑證數量（成功取得並加入的憑證，失敗回傳 0）
     Private Function AddFromCertificateFile(ByVal filePath As String) As Integer
         Try
-            Dim cert As New Security.Cryptography.X509Certificates.X509Certificate2(filePath)
+            Dim cert As Security.Cryptography.X509Certificates.X509Certificate2
+            If Path.GetExtension(filePath) = ".p7b" Then
+                ' A .p7b file is a PKCS #7 bundle of certificates; its first certificate is the one added.
+                Dim bundle As New Security.Cryptography.Pkcs.SignedCms()
+                bundle.Decode(File.ReadAllBytes(filePath))
+                cert = bundle.Certificates(0)
+            Else
+                cert = New Security.Cryptography.X509Certificates.X509Certificate2(filePath)
+            End If
             Dim thumbprint As String = cert.Thumbprint?.Trim()     ' 指紋（Thumbprint）
             Dim subject As String = cert.Subject?.Trim()     ' 包含 CN、O 等資訊
             ' An empty thumbprint is treated as an invalid file; a constructor failure lands in
@@ -307,10 +315,10 @@ Public Class frmLockBySignature
             Dim ext As String = Path.GetExtension(p)
             If Not (String.Equals(ext, ".exe", StringComparison.OrdinalIgnoreCase) OrElse
                     String.Equals(ext, ".lnk", StringComparison.OrdinalIgnoreCase)) Then Continue For
-            If String.Equals(Path.GetFileName(p), selfExeName, StringComparison.OrdinalIgnoreCase) Then Continue For
 
             Dim exePath = ResolveToExePath(p)
             If String.IsNullOrEmpty(exePath) OrElse Not File.Exists(exePath) Then Continue For
+            If String.Equals(Path.GetFileName(exePath), selfExeName, StringComparison.OrdinalIgnoreCase) Then Continue For
 
             Dim certs = GetAllSignerCertsFromSignedFile(exePath)
             If certs Is Nothing Then Continue For

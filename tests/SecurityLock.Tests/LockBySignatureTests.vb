@@ -70,22 +70,26 @@ Public Class LockBySignatureTests
     End Sub
 
     <Test>
-    Public Sub AnUnsignedProgramAndAnInvalidCertificateAreRefusedAndACertificateFileIsAdded()
+    Public Sub AnUnsignedProgramAndAnInvalidCertificateAreRefusedAndCertificateAndBundleFilesAreAdded()
+        Dim bundled = NewCertificate("Bundled Publisher"), bundle = Path.Combine(Folder, "bundle.p7b")
+        Run("openssl", $"x509 -inform DER -in ""{bundled}"" -out ""{bundled}.pem""")
+        Run("openssl", $"crl2pkcs7 -nocrl -certfile ""{bundled}.pem"" -outform DER -out ""{bundle}""")
         Dim screen = Open(Of frmLockBySignature)(Main.biLockerBySignature)
-        Dialogs.Answer("Open", $"""{NewFile("plain.exe")}"" ""{NewFile("bad.cer", "not a certificate")}"" ""{NewCertificate("Filed Publisher")}""")
+        Dialogs.Answer("Open", $"""{NewFile("plain.exe")}"" ""{NewFile("bad.cer", "not a certificate")}"" ""{NewCertificate("Filed Publisher")}"" ""{bundle}""")
         Dialogs.Answer("OK")
         Dialogs.Answer("OK")
         screen.btnXAddSignature.PerformClick()
 
-        Assert.That(Publishers(screen), [Is].EqualTo({"CN=Filed Publisher"}))
-        Assert.That(SubKeysOf(Registry.LocalMachine, CertificatesPath).Length, [Is].EqualTo(1))
+        Assert.That(Publishers(screen), [Is].EqualTo({"CN=Filed Publisher", "CN=Bundled Publisher"}))
+        Assert.That(SubKeysOf(Registry.LocalMachine, CertificatesPath).Length, [Is].EqualTo(2))
     End Sub
 
     <Test>
     Public Sub ADroppedShortcutAddsItsTargetsSignerAndTheProgramsOwnPublisherIsSkipped()
         Dim screen = Open(Of frmLockBySignature)(Main.biLockerBySignature)
         Drop(screen.atSignatureList, SignedExe("own.exe", "RenveVo Software"), NewFile("plain.exe"),
-             NewShortcut("other.lnk", SignedExe("other.exe", "Other Publisher")))
+             NewShortcut("other.lnk", SignedExe("other.exe", "Other Publisher")),
+             NewShortcut("self.lnk", SignedExe(Path.GetFileName(Application.ExecutablePath), "Own Copy")))
 
         Assert.That(Publishers(screen), [Is].EqualTo({"CN=Other Publisher"}))
         Assert.That(ValuesOf(Registry.CurrentUser, ListPath).Single(), Does.Contain("|" & Path.Combine(Folder, "other.lnk") & "|"))
