@@ -51,6 +51,7 @@ Module Module_AllowLockByName
                         Dim index As Integer = AdvTreeName.Nodes.Add(iNode)
                     End If
                 Next valueName
+                rk.Close()
             End If
         Catch ex As Exception
         End Try
@@ -131,6 +132,7 @@ Module Module_AllowLockByName
                         End If
                     End If
                 Next
+                rk.Close()
             End If
         Catch ex As Exception
         End Try
@@ -149,6 +151,7 @@ Module Module_AllowLockByName
                 ' quiet when it is absent.
                 rk.DeleteValue(RegistryPath.RGV_Explorer_Rk, False)
                 rk.DeleteSubKeyTree(RegistryPath.RGV_Explorer_Rk, False)
+                rk.Close()
             End If
         Catch ex As Exception
         End Try
@@ -173,6 +176,7 @@ Module Module_AllowLockByName
                         End If
                     End If
                 Next valueName
+                rk.Close()
             End If
         Catch ex As Exception
         End Try
@@ -204,6 +208,7 @@ Module Module_AllowLockByName
             rk = Registry.CurrentUser.CreateSubKey(rkPath)
             ' An Integer is stored as a DWORD of 1, set before the list is rewritten.
             rk.SetValue(RegistryPath.RGV_Explorer_Rk, 1)
+            rk.Close()
             Application.DoEvents()
 
             Dim rkPath2 As String = String.Format(RegistryPath.RegPolicies_Explorer_DisallowRun, rkPath)
@@ -249,6 +254,7 @@ Module Module_AllowLockByName
                     ' ends saving.
                     rk.SetValue((i + 1).ToString, keyNames(i))
                 Next
+                rk.Close()
             End If
         Catch ex As Exception
         End Try
