@@ -48,7 +48,7 @@ Module Module_AllowLockByName
                         iNode.Image = c
 
                         FormSetting.SetAdvTreeNodeHeightFromContext(iNode)
-                        Dim index As Integer = AdvTreeName.Nodes.Add(iNode)
+                        AdvTreeName.Nodes.Add(iNode)
                     End If
                 Next valueName
                 rk.Close()
@@ -82,7 +82,7 @@ Module Module_AllowLockByName
                 If name1.ToLower = IO.Path.GetFileName(Application.ExecutablePath).ToLower Then
                     Dim InfoString As String = LangStrPadding.SC_Not_block_yourself
                     MultiLanguage.StringUpdateLangText(InfoString, 2800)
-                    Dim dr As DialogResult = MessageBox.Show(InfoString, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show(InfoString, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Exit Sub
                 Else
 
@@ -90,7 +90,7 @@ Module Module_AllowLockByName
                         Dim iNode As New Node(name1)
                         ' When saved, the full path becomes the value name and the bare file name
                         ' the value data.
-                        Dim index2 As Integer = iNode.Cells.Add(New Cell(name2))
+                        iNode.Cells.Add(New Cell(name2))
 
                         ' set icon 
                         Dim c As Image = MyClsIcon.GetFileFolderDefaultImage(name2, MyClsIcon.IconSize.Large)
@@ -172,7 +172,7 @@ Module Module_AllowLockByName
                             iNode.Cells.Add(New Cell(valueName))
 
                             FormSetting.SetAdvTreeNodeHeightFromContext(iNode)
-                            Dim index As Integer = AdvTreeName.Nodes.Add(iNode)
+                            AdvTreeName.Nodes.Add(iNode)
                         End If
                     End If
                 Next valueName
@@ -192,7 +192,7 @@ Module Module_AllowLockByName
             If name1 <> "" Then
                 If name2 <> "" Then
                     Dim iNode As New Node(name2)
-                    Dim index2 As Integer = iNode.Cells.Add(New Cell(name1))
+                    iNode.Cells.Add(New Cell(name1))
 
                     FormSetting.SetAdvTreeNodeHeightFromContext(iNode)
                     AdvTreeName.Nodes.Add(iNode)
@@ -220,7 +220,7 @@ Module Module_AllowLockByName
             rk = Registry.CurrentUser.CreateSubKey(rkPath2)
             If rk IsNot Nothing Then
                 'Delete duplicates
-                Dim keyNames As List(Of String) = New List(Of String)()
+                Dim keyNames As List(Of String)
 
                 ' 取得所有項目
                 keyNames = AdvTreeName.Nodes.Cast(Of Node) _

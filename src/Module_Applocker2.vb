@@ -35,14 +35,14 @@ Module Module_Applocker2
                         If ReadValue <> "" Then
                             If rkv <> "" Then
                                 Dim ni As New DevComponents.AdvTree.Node(ReadValue)
-                                Dim nc As Integer = ni.Cells.Add(New DevComponents.AdvTree.Cell(rkv))
+                                ni.Cells.Add(New DevComponents.AdvTree.Cell(rkv))
                                 Dim xx As Image = W10MPCL.MyClsIcon.GetFileFolderDefaultImage(rkv, W10MPCL.MyClsIcon.IconSize.SMALL_Icon)
                                 ' Falls back to a 16-pixel blank image when no icon can be found
                                 ' for the path.
                                 If xx Is Nothing Then xx = W10MPCL.MyClsIcon.GetSystemNullImageByDPI(16)
                                 ni.Image = xx
                                 W10MPCL.FormSetting.SetAdvTreeNodeHeight(ni)
-                                Dim tmp As Integer = .Nodes.Add(ni)
+                                .Nodes.Add(ni)
                             End If
                         End If
                     Next
@@ -71,18 +71,18 @@ Module Module_Applocker2
                 If ReadValue.ToLower = IO.Path.GetFileName(Application.ExecutablePath).ToLower Then
                     Dim lang As String = "Can_not_disable_self_program!"
                     W10MPCL.MultiLanguage.StringUpdateLangText(lang, 2800)
-                    Dim fa As Windows.Forms.DialogResult = MessageBox.Show(lang, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    MessageBox.Show(lang, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Else
                     If ReadValue <> "" Then
                         If wn <> "" Then
                             With AdvTreeName
                                 Dim ni As New DevComponents.AdvTree.Node(ReadValue)
-                                Dim nc As Integer = ni.Cells.Add(New DevComponents.AdvTree.Cell(wn))
+                                ni.Cells.Add(New DevComponents.AdvTree.Cell(wn))
                                 Dim xx As Image = W10MPCL.MyClsIcon.GetFileFolderDefaultImage(wn, W10MPCL.MyClsIcon.IconSize.SMALL_Icon)
                                 If xx Is Nothing Then xx = W10MPCL.MyClsIcon.GetSystemNullImageByDPI(16)
                                 ni.Image = xx
                                 W10MPCL.FormSetting.SetAdvTreeNodeHeight(ni)
-                                Dim tmp As Integer = .Nodes.Add(ni)
+                                .Nodes.Add(ni)
                             End With
                         End If
                     End If
@@ -172,7 +172,7 @@ Module Module_Applocker2
                         If rkv <> "" Then
                             If ReadValue <> "" Then
                                 Dim ni As New DevComponents.AdvTree.Node(rkv)
-                                Dim nc As Integer = ni.Cells.Add(New DevComponents.AdvTree.Cell(ReadValue))
+                                ni.Cells.Add(New DevComponents.AdvTree.Cell(ReadValue))
                                 W10MPCL.FormSetting.SetAdvTreeNodeHeight(ni)
                                 .Nodes.Add(ni)
                             End If
@@ -195,9 +195,9 @@ Module Module_Applocker2
             If rkiData1 <> "" Then
                 If rkiData2 <> "" Then
                     Dim ni As New DevComponents.AdvTree.Node(rkiData1)
-                    Dim nc As Integer = ni.Cells.Add(New DevComponents.AdvTree.Cell(rkiData2))
+                    ni.Cells.Add(New DevComponents.AdvTree.Cell(rkiData2))
                     W10MPCL.FormSetting.SetAdvTreeNodeHeight(ni)
-                    Dim tmp As Integer = AdvTreeName.Nodes.Add(ni)
+                    AdvTreeName.Nodes.Add(ni)
                 End If
             End If
         Catch ex As Exception

@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Security.Cryptography
 Imports Microsoft.Win32
-Imports System.Runtime.InteropServices
 
 Module Module_HashLocker
 
@@ -147,11 +146,11 @@ Module Module_HashLocker
                 If String.IsNullOrEmpty(shaValue) Then Continue For
 
                 Dim NewNode As New DevComponents.AdvTree.Node(fileName)
-                Dim cell1 As Integer = NewNode.Cells.Add(New DevComponents.AdvTree.Cell(shaValue))
+                NewNode.Cells.Add(New DevComponents.AdvTree.Cell(shaValue))
                 NewNode.Tag = New HashEntry(shaValue, md5Value, fileName, fileSize, fullPath)
                 NewNode.CheckBoxVisible = True
                 Call WMPCL.FormSetting.SetAdvTreeNodeHeightFromContext(NewNode)
-                Dim nodeindex As Integer = AdvTreeName.Nodes.Add(NewNode)
+                AdvTreeName.Nodes.Add(NewNode)
             Next
             rk.Close()
         Catch
@@ -171,11 +170,11 @@ Module Module_HashLocker
         Next
 
         Dim NewNode As New DevComponents.AdvTree.Node(If(String.IsNullOrWhiteSpace(fileName), vbNullString, fileName))
-        Dim cell1 As Integer = NewNode.Cells.Add(New DevComponents.AdvTree.Cell(sha256))
+        NewNode.Cells.Add(New DevComponents.AdvTree.Cell(sha256))
         NewNode.Tag = New HashEntry(sha256, If(md5Hash, ""), If(String.IsNullOrWhiteSpace(fileName), vbNullString, fileName), fileSize, If(fullPath, ""))
         NewNode.CheckBoxVisible = True
         Call WMPCL.FormSetting.SetAdvTreeNodeHeightFromContext(NewNode)
-        Dim nodeindex As Integer = AdvTreeName.Nodes.Add(NewNode)
+        AdvTreeName.Nodes.Add(NewNode)
     End Sub
 
     Public Function SaveHashBlockList(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree) As Boolean
@@ -187,7 +186,7 @@ Module Module_HashLocker
             ' policy entries in place.
             RemoveOurHashesFromSRP(DisallowRunByHashKeyName)
 
-            Dim result As Boolean = WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, DisallowRunByHashKeyName)
+            WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, DisallowRunByHashKeyName)
             Application.DoEvents()
 
             rk = Registry.CurrentUser.CreateSubKey(DisallowRunByHashKeyName)
@@ -258,7 +257,7 @@ Module Module_HashLocker
                 End If
                 rk.SetValue("HashAlg", HashAlgMD5, RegistryValueKind.DWord)
                 ' Written as a QWord so sizes above 4 GB fit.
-                rk.SetValue("ItemSize", CLng(fileSize), RegistryValueKind.QWord)
+                rk.SetValue("ItemSize", fileSize, RegistryValueKind.QWord)
                 rk.SetValue("FriendlyName", If(String.IsNullOrWhiteSpace(friendlyName), "", friendlyName), RegistryValueKind.String)
                 rk.SetValue("SaferFlags", 0, RegistryValueKind.DWord)
                 rk.SetValue("Description", "", RegistryValueKind.String)
@@ -311,7 +310,7 @@ Module Module_HashLocker
         Try
             Dim DisallowRunByHashKeyName As String = Module_Main.configKeyName & "\DisallowRunByHash"
             RemoveOurHashesFromSRP(DisallowRunByHashKeyName)
-            Dim result As Boolean = WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, DisallowRunByHashKeyName)
+            WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, DisallowRunByHashKeyName)
             Return True
         Catch
             Return False

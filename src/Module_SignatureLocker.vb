@@ -142,11 +142,11 @@ Module Module_SignatureLocker
         Next
 
         Dim NewNode As New DevComponents.AdvTree.Node(subject)
-        Dim cell1 As Integer = NewNode.Cells.Add(New DevComponents.AdvTree.Cell(thumbprint))
+        NewNode.Cells.Add(New DevComponents.AdvTree.Cell(thumbprint))
         NewNode.Tag = New SignatureEntry(thumbprint, subject, filePath, certData)
         NewNode.CheckBoxVisible = True
         Call WMPCL.FormSetting.SetAdvTreeNodeHeightFromContext(NewNode)
-        Dim nodeindex As Integer = AdvTreeName.Nodes.Add(NewNode)
+        AdvTreeName.Nodes.Add(NewNode)
     End Sub
 
     ''' <summary>

@@ -125,7 +125,7 @@ Public Class frmLockBySignature
         End If
 
         If Not File.Exists(exePath) Then
-            Dim rr = MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return 0
         End If
 
@@ -134,14 +134,14 @@ Public Class frmLockBySignature
         ' Compared by file name only, ignoring case and folder, so any file named like this
         ' program, or a shortcut to it, is refused, wherever it lives.
         If String.Equals(Path.GetFileName(exePath), selfFileName, StringComparison.OrdinalIgnoreCase) Then
-            Dim rr = MessageBox.Show(strMsgCantAddSelf, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(strMsgCantAddSelf, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return 0
         End If
 
         Dim certs = GetAllSignerCertsFromSignedFile(exePath)
         ' Nothing and an empty list both mean the file carries no usable signature.
         If certs Is Nothing OrElse certs.Count = 0 Then
-            Dim rr = MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return 0
         End If
 
@@ -175,7 +175,7 @@ Public Class frmLockBySignature
             ' the Catch below with the same message.
             If String.IsNullOrEmpty(thumbprint) Then
                 ' 不是有效的憑證檔案
-                Dim rr = MessageBox.Show(strMsgInvalidCert, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(strMsgInvalidCert, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return 0
             End If
             ' 如果與 Diamond 簽章是同一家（例如同一間發行公司），就不加入，以免變成自動戒護名單（導致 Diamond 不能正常使用）
@@ -191,7 +191,7 @@ Public Class frmLockBySignature
             Return 1
         Catch ex As Exception
             ' 不是有效的憑證檔案
-            Dim rr = MessageBox.Show(strMsgInvalidCert, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(strMsgInvalidCert, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return 0
         End Try
     End Function
@@ -213,7 +213,7 @@ Public Class frmLockBySignature
 
             Dim exePath As String = ResolveToExePath(filePath)
             If String.IsNullOrEmpty(exePath) OrElse Not File.Exists(exePath) Then
-                Dim rr = MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
@@ -227,7 +227,7 @@ Public Class frmLockBySignature
             End Try
 
             If signerCert Is Nothing Then
-                Dim rr = MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(strMsgNotSigned, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
