@@ -17,7 +17,7 @@ Public Class frmAllowByName
     Dim strMsgConfirmDelete As String = WMPCL.MultiLanguage.DefLang.LNC_ConfirmDelete
     Dim strMsgAdded As String = WMPCL.MultiLanguage.DefLang.LNC_Added
 
-    Private Sub frmSecDrvProgram_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAllowByName_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         MultiLanguage()
         SetControlProperty()
         initCanRun()

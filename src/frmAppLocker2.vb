@@ -17,7 +17,7 @@ Public Class frmAppLocker2
     Private str2 As String = "Only restricted apps will be allowed to run on your PC"
     Private str3 As String = "Program|Program.exe"
 
-    Private Sub frmSecDrvProgram_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub frmAppLocker2_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
 
         MultiLanguage()
 
@@ -104,7 +104,7 @@ Public Class frmAppLocker2
 
     End Sub
 
-    Private Sub frmApplocker2_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub frmAppLocker2_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 
         If Not initFinished Then Exit Sub
 
@@ -236,7 +236,7 @@ Public Class frmAppLocker2
 
     End Sub
 
-    Private Sub dgvxPCR_SelectionChanged(sender As Object, e As EventArgs) Handles atProgramRun.SelectedIndexChanged
+    Private Sub atProgramRun_SelectionChanged(sender As Object, e As EventArgs) Handles atProgramRun.SelectedIndexChanged
 
         SetControlStatusPCR()
 

@@ -30,7 +30,7 @@ Public Class frmLockByHash
     Private strMsgInvalidHash As String = "The SHA256 hash is not valid."
     Private strEnterHash As String = "Enter the SHA256 hash:"
 
-    Private Sub frmHashLocker_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmLockByHash_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         MultiLanguage()
         SetControlProperty()
 

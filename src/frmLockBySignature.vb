@@ -27,7 +27,7 @@ Public Class frmLockBySignature
     Private isInitialized As Boolean
     Private checkingAll As Boolean
 
-    Private Sub frmSignatureLocker_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmLockBySignature_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Call MultiLanguage()
         Call SetControlProperty()
         GetSignatureBlockList(atSignatureList)
