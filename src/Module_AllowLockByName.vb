@@ -42,10 +42,10 @@ Module Module_AllowLockByName
                         iNode.Cells.Add(New Cell(valueName))
 
                         ' set icon 
-                        Dim c As Image = MyClsIcon.GetFileFolderDefaultImage(valueName, MyClsIcon.IconSize.Large)
+                        Dim icon As Image = MyClsIcon.GetFileFolderDefaultImage(valueName, MyClsIcon.IconSize.Large)
                         ' Files without an icon get the 16 pixel placeholder.
-                        If c Is Nothing Then c = MyClsIcon.GetSystemNullImageByDPI(16)
-                        iNode.Image = c
+                        If icon Is Nothing Then icon = MyClsIcon.GetSystemNullImageByDPI(16)
+                        iNode.Image = icon
 
                         FormSetting.SetAdvTreeNodeHeightFromContext(iNode)
                         AdvTreeName.Nodes.Add(iNode)
@@ -75,27 +75,27 @@ Module Module_AllowLockByName
                 FileFilter2Info & "(*.*)|*.*"
 
             If OFDName.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Dim name1 As String = IO.Path.GetFileName(OFDName.FileName)
-                Dim name2 As String = OFDName.FileName
+                Dim fileName As String = IO.Path.GetFileName(OFDName.FileName)
+                Dim filePath As String = OFDName.FileName
                 ' Matched on file name only, so any executable sharing the tool's file name is
                 ' refused wherever it lives.
-                If name1.ToLower = IO.Path.GetFileName(Application.ExecutablePath).ToLower Then
+                If fileName.ToLower = IO.Path.GetFileName(Application.ExecutablePath).ToLower Then
                     Dim InfoString As String = LangStrPadding.SC_Not_block_yourself
                     MultiLanguage.StringUpdateLangText(InfoString, 2800)
                     MessageBox.Show(InfoString, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Exit Sub
                 Else
 
-                    If name1 <> "" AndAlso name2 <> "" Then
-                        Dim iNode As New Node(name1)
+                    If fileName <> "" AndAlso filePath <> "" Then
+                        Dim iNode As New Node(fileName)
                         ' When saved, the full path becomes the value name and the bare file name
                         ' the value data.
-                        iNode.Cells.Add(New Cell(name2))
+                        iNode.Cells.Add(New Cell(filePath))
 
                         ' set icon 
-                        Dim c As Image = MyClsIcon.GetFileFolderDefaultImage(name2, MyClsIcon.IconSize.Large)
-                        If c Is Nothing Then c = MyClsIcon.GetSystemNullImageByDPI(16)
-                        iNode.Image = c
+                        Dim icon As Image = MyClsIcon.GetFileFolderDefaultImage(filePath, MyClsIcon.IconSize.Large)
+                        If icon Is Nothing Then icon = MyClsIcon.GetSystemNullImageByDPI(16)
+                        iNode.Image = icon
 
                         FormSetting.SetAdvTreeNodeHeightFromContext(iNode)
                         AdvTreeName.Nodes.Add(iNode)
@@ -118,17 +118,17 @@ Module Module_AllowLockByName
 
             rk = Registry.CurrentUser.CreateSubKey(rkPath)
             If rk IsNot Nothing Then
-                Dim fn As String = IO.Path.GetFileName(Application.ExecutablePath)
-                Dim n1 As String = ConstantsLangStrPadding.Instance_only_status
+                Dim selfFileName As String = IO.Path.GetFileName(Application.ExecutablePath)
+                Dim alwaysAllowedName As String = ConstantsLangStrPadding.Instance_only_status
 
                 For Each node As Node In AdvTreeName.Nodes
-                    Dim tmpstr As String = node.Text
+                    Dim fileName As String = node.Text
                     Dim keyName As String = node.Cells(1).Text
                     ' Under Option Compare Text these checks ignore case, so the tool itself and
-                    ' n1 are never written here whatever their casing.
-                    If tmpstr <> fn Then
-                        If tmpstr <> n1 Then
-                            rk.SetValue(keyName, tmpstr)
+                    ' alwaysAllowedName are never written here whatever their casing.
+                    If fileName <> selfFileName Then
+                        If fileName <> alwaysAllowedName Then
+                            rk.SetValue(keyName, fileName)
                         End If
                     End If
                 Next
@@ -186,13 +186,13 @@ Module Module_AllowLockByName
         Try
             ' The name is the next position, e.g. "4" with three nodes, so it is never empty and
             ' the check below always passes.
-            Dim name1 As String = (AdvTreeName.Nodes.Count + 1).ToString
-            Dim name2 As String = IO.Path.GetFileName(FileName)
+            Dim number As String = (AdvTreeName.Nodes.Count + 1).ToString
+            Dim exeName As String = IO.Path.GetFileName(FileName)
 
-            If name1 <> "" Then
-                If name2 <> "" Then
-                    Dim iNode As New Node(name2)
-                    iNode.Cells.Add(New Cell(name1))
+            If number <> "" Then
+                If exeName <> "" Then
+                    Dim iNode As New Node(exeName)
+                    iNode.Cells.Add(New Cell(number))
 
                     FormSetting.SetAdvTreeNodeHeightFromContext(iNode)
                     AdvTreeName.Nodes.Add(iNode)
@@ -233,18 +233,18 @@ Module Module_AllowLockByName
 
                 ' The Distinct above and the Contains checks below compare by exact case, unlike
                 ' the <> checks in this module, so names differing only in case stay separate.
-                Dim fn As String = IO.Path.GetFileName(Application.ExecutablePath)
-                Dim n1 As String = ConstantsLangStrPadding.Instance_only_status
+                Dim selfFileName As String = IO.Path.GetFileName(Application.ExecutablePath)
+                Dim alwaysAllowedName As String = ConstantsLangStrPadding.Instance_only_status
 
                 ' 確認自己的程式名在項目中
-                If keyNames.Contains(fn) = False Then
-                    ' Appending the tool and n1 after de-duplication keeps both in the allowed
+                If keyNames.Contains(selfFileName) = False Then
+                    ' Appending both names after de-duplication keeps them in the allowed
                     ' list even when the tree lacks them.
-                    keyNames.Add(fn)
+                    keyNames.Add(selfFileName)
                 End If
 
-                If keyNames.Contains(n1) = False Then
-                    keyNames.Add(n1)
+                If keyNames.Contains(alwaysAllowedName) = False Then
+                    keyNames.Add(alwaysAllowedName)
                 End If
 
                 ' 寫入 registry

@@ -36,11 +36,11 @@ Module Module_Applocker2
                             If rkv <> "" Then
                                 Dim ni As New DevComponents.AdvTree.Node(ReadValue)
                                 ni.Cells.Add(New DevComponents.AdvTree.Cell(rkv))
-                                Dim xx As Image = W10MPCL.MyClsIcon.GetFileFolderDefaultImage(rkv, W10MPCL.MyClsIcon.IconSize.SMALL_Icon)
+                                Dim icon As Image = W10MPCL.MyClsIcon.GetFileFolderDefaultImage(rkv, W10MPCL.MyClsIcon.IconSize.SMALL_Icon)
                                 ' Falls back to a 16-pixel blank image when no icon can be found
                                 ' for the path.
-                                If xx Is Nothing Then xx = W10MPCL.MyClsIcon.GetSystemNullImageByDPI(16)
-                                ni.Image = xx
+                                If icon Is Nothing Then icon = W10MPCL.MyClsIcon.GetSystemNullImageByDPI(16)
+                                ni.Image = icon
                                 W10MPCL.FormSetting.SetAdvTreeNodeHeight(ni)
                                 .Nodes.Add(ni)
                             End If
@@ -56,31 +56,31 @@ Module Module_Applocker2
     Public Sub AddRestrictExeLivItems(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree, ByVal OFDName As OpenFileDialog)
         Try
             OFDName.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
-            Dim lang1 As String = "ALL_Files"
-            Dim lang2 As String = "*.*"
+            Dim filterName As String = "ALL_Files"
+            Dim filterPattern As String = "*.*"
             If W10MPCL.MultiLanguage.CurrentLanguage <> W10MPCL.MultiLanguage.LanguageType.English.ToString Then
-                W10MPCL.MultiLanguage.StringUpdateLangText(lang1, 1508)
-                W10MPCL.MultiLanguage.StringUpdateLangText(lang1, 13)
+                W10MPCL.MultiLanguage.StringUpdateLangText(filterName, 1508)
+                W10MPCL.MultiLanguage.StringUpdateLangText(filterName, 13)
             End If
-            OFDName.Filter = lang1 & "|" & lang2
+            OFDName.Filter = filterName & "|" & filterPattern
             If OFDName.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Dim ReadValue As String = IO.Path.GetFileName(OFDName.FileName)
-                Dim wn As String = OFDName.FileName
+                Dim fileName As String = IO.Path.GetFileName(OFDName.FileName)
+                Dim filePath As String = OFDName.FileName
                 ' Only the file name is compared, ignoring case, so a file with this program's
                 ' name is refused whatever folder it is in.
-                If ReadValue.ToLower = IO.Path.GetFileName(Application.ExecutablePath).ToLower Then
+                If fileName.ToLower = IO.Path.GetFileName(Application.ExecutablePath).ToLower Then
                     Dim lang As String = "Can_not_disable_self_program!"
                     W10MPCL.MultiLanguage.StringUpdateLangText(lang, 2800)
                     MessageBox.Show(lang, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Else
-                    If ReadValue <> "" Then
-                        If wn <> "" Then
+                    If fileName <> "" Then
+                        If filePath <> "" Then
                             With AdvTreeName
-                                Dim ni As New DevComponents.AdvTree.Node(ReadValue)
-                                ni.Cells.Add(New DevComponents.AdvTree.Cell(wn))
-                                Dim xx As Image = W10MPCL.MyClsIcon.GetFileFolderDefaultImage(wn, W10MPCL.MyClsIcon.IconSize.SMALL_Icon)
-                                If xx Is Nothing Then xx = W10MPCL.MyClsIcon.GetSystemNullImageByDPI(16)
-                                ni.Image = xx
+                                Dim ni As New DevComponents.AdvTree.Node(fileName)
+                                ni.Cells.Add(New DevComponents.AdvTree.Cell(filePath))
+                                Dim icon As Image = W10MPCL.MyClsIcon.GetFileFolderDefaultImage(filePath, W10MPCL.MyClsIcon.IconSize.SMALL_Icon)
+                                If icon Is Nothing Then icon = W10MPCL.MyClsIcon.GetSystemNullImageByDPI(16)
+                                ni.Image = icon
                                 W10MPCL.FormSetting.SetAdvTreeNodeHeight(ni)
                                 .Nodes.Add(ni)
                             End With
@@ -190,12 +190,12 @@ Module Module_Applocker2
         Try
             ' The new number is one more than the node count. Only the file name is kept, not the
             ' folder. An empty file name adds nothing.
-            Dim rkiData1 As String = (AdvTreeName.Nodes.Count + 1).ToString
-            Dim rkiData2 As String = IO.Path.GetFileName(FileName)
-            If rkiData1 <> "" Then
-                If rkiData2 <> "" Then
-                    Dim ni As New DevComponents.AdvTree.Node(rkiData1)
-                    ni.Cells.Add(New DevComponents.AdvTree.Cell(rkiData2))
+            Dim number As String = (AdvTreeName.Nodes.Count + 1).ToString
+            Dim exeName As String = IO.Path.GetFileName(FileName)
+            If number <> "" Then
+                If exeName <> "" Then
+                    Dim ni As New DevComponents.AdvTree.Node(number)
+                    ni.Cells.Add(New DevComponents.AdvTree.Cell(exeName))
                     W10MPCL.FormSetting.SetAdvTreeNodeHeight(ni)
                     AdvTreeName.Nodes.Add(ni)
                 End If
@@ -211,7 +211,7 @@ Module Module_Applocker2
     ''' </summary>
     Public Sub SaveRunExe(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree)
         Try
-            Dim rkai As Boolean = False
+            Dim selfListed As Boolean = False
             Dim rktmp As String = "Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\RestrictRun"
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(rktmp, False)
             Application.DoEvents()
@@ -220,13 +220,13 @@ Module Module_Applocker2
                 With AdvTreeName
                     For Each nd As DevComponents.AdvTree.Node In .Nodes
                         If nd.Cells(1).Text.ToLower = IO.Path.GetFileName(Application.ExecutablePath).ToLower Then
-                            rkai = True
+                            selfListed = True
                         End If
                     Next
                     ' If this program is not on the list, it takes name "1" and the tree entries
                     ' move up by one. Example: a.exe, b.exe gives "1"=this program, "2"=a.exe,
                     ' "3"=b.exe.
-                    If rkai = False Then
+                    If selfListed = False Then
                         rk.SetValue(1.ToString, IO.Path.GetFileName(Application.ExecutablePath))
                         For i As Integer = 0 To .Nodes.Count - 1
                             rk.SetValue((i + 2).ToString, .Nodes(i).Cells(1).Text)

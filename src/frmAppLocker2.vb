@@ -13,9 +13,9 @@ Public Class frmAppLocker2
     ''' English defaults; MultiLanguage replaces these three strings when another language is
     ''' active.
     ''' </summary>
-    Private str1 As String = "Restrict App"
-    Private str2 As String = "Only restricted apps will be allowed to run on your PC"
-    Private str3 As String = "Program|Program.exe"
+    Private strRestrictAppHelp As String = "Restrict App"
+    Private strAppCanRunHelp As String = "Only restricted apps will be allowed to run on your PC"
+    Private strExeFilter As String = "Program|Program.exe"
 
     Private Sub frmAppLocker2_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
 
@@ -30,11 +30,11 @@ Public Class frmAppLocker2
         ' Runs after MultiLanguage so the captions pick up the translated group box titles.
         BalloonTip1.SetBalloonCaption(sbRestrictAppHelp, gbRestrictEXE.Text)
 
-        BalloonTip1.SetBalloonText(sbRestrictAppHelp, str1)
+        BalloonTip1.SetBalloonText(sbRestrictAppHelp, strRestrictAppHelp)
 
         BalloonTip1.SetBalloonCaption(sbAppCanRunHelp, gbRunEXE.Text)
 
-        BalloonTip1.SetBalloonText(sbAppCanRunHelp, str2)
+        BalloonTip1.SetBalloonText(sbAppCanRunHelp, strAppCanRunHelp)
 
         AddHandler Me.BalloonTip1.BalloonDisplaying, AddressOf ShowHelpTip.BalloonTip_BalloonDisplaying
 
@@ -80,11 +80,11 @@ Public Class frmAppLocker2
 
         W10MPCL.MultiLanguage.ComponentUpdateLangText(btnXSaveRunExe, 47)
 
-        W10MPCL.MultiLanguage.StringUpdateLangText(str1, 2303)
+        W10MPCL.MultiLanguage.StringUpdateLangText(strRestrictAppHelp, 2303)
 
-        W10MPCL.MultiLanguage.StringUpdateLangText(str2, 2304)
+        W10MPCL.MultiLanguage.StringUpdateLangText(strAppCanRunHelp, 2304)
 
-        W10MPCL.MultiLanguage.StringUpdateLangText(str3, 1508)
+        W10MPCL.MultiLanguage.StringUpdateLangText(strExeFilter, 1508)
 
     End Sub
 
@@ -201,7 +201,7 @@ Public Class frmAppLocker2
         ' The dialog starts in Program Files on every add.
         OFDExe.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
 
-        OFDExe.Filter = str3 + "|Program.exe|*.exe|All files|*.*"
+        OFDExe.Filter = strExeFilter + "|Program.exe|*.exe|All files|*.*"
 
         If OFDExe.ShowDialog = Windows.Forms.DialogResult.OK Then
 
