@@ -12,7 +12,7 @@ Module Module_HashLocker
     ''' Each blocked file gets its own subkey under this path, holding the MD5 item with a "sha256"
     ''' child for the SHA-256 item.
     ''' </summary>
-    Private Const SrpHashesPath As String = "SOFTWARE\Policies\Microsoft\Windows\Safer\CodeIdentifiers\0\Hashes"
+    Private Const SrpHashesPath As String = SrpBasePath & "\0\Hashes"
     Private Const HashAlgMD5 As Integer = &H8003    ' MD5
     Private Const HashAlgSHA256 As Integer = &H800C  ' SHA-256
 
@@ -31,7 +31,7 @@ Module Module_HashLocker
         Public Sub New(sha256 As String, md5 As String, fileName As String, Optional fileSize As Long = 0, Optional fullPath As String = "")
             Me.SHA256 = sha256
             Me.MD5 = If(md5 Is Nothing, "", md5)
-            Me.FileName = If(fileName, vbNullString)
+            Me.FileName = fileName
             Me.FileSize = fileSize
             Me.FullPath = If(fullPath, "")
         End Sub
@@ -123,7 +123,7 @@ Module Module_HashLocker
     Public Sub GetHashBlockList(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree)
         Try
             AdvTreeName.Nodes.Clear()
-            Dim DisallowRunByHashKeyName As String = Module_Main.configKeyName & "\DisallowRunByHash"
+            Dim DisallowRunByHashKeyName As String = Module_Main.configKeyName & "\" & HashBlockSubKey
             rk = Registry.CurrentUser.OpenSubKey(DisallowRunByHashKeyName, False)
             If rk Is Nothing Then Exit Sub
 
@@ -179,7 +179,7 @@ Module Module_HashLocker
 
     Public Function SaveHashBlockList(ByVal AdvTreeName As DevComponents.AdvTree.AdvTree) As Boolean
         Try
-            Dim DisallowRunByHashKeyName As String = Module_Main.configKeyName & "\DisallowRunByHash"
+            Dim DisallowRunByHashKeyName As String = Module_Main.configKeyName & "\" & HashBlockSubKey
 
             ' Machine keys must be removed before the user list is deleted, because the list holds
             ' their only record of the subkey names. Reversing these steps would leave the old
@@ -238,7 +238,7 @@ Module Module_HashLocker
                     rk.SetValue("CheckExes", 0, RegistryValueKind.DWord)
                 End If
             End Using
-            Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Policies\Microsoft\Windows\Safer\CodeIdentifiers\0")?.Close()
+            Microsoft.Win32.Registry.LocalMachine.CreateSubKey(SrpBasePath & "\0")?.Close()
         Catch
         End Try
     End Sub
@@ -308,7 +308,7 @@ Module Module_HashLocker
     ''' </summary>
     Public Function RestoreHashBlockList() As Boolean
         Try
-            Dim DisallowRunByHashKeyName As String = Module_Main.configKeyName & "\DisallowRunByHash"
+            Dim DisallowRunByHashKeyName As String = Module_Main.configKeyName & "\" & HashBlockSubKey
             RemoveOurHashesFromSRP(DisallowRunByHashKeyName)
             WMPCL.OperateRegistry.REG_DeleteSubKey(Registry.CurrentUser, DisallowRunByHashKeyName)
             Return True
