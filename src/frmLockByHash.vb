@@ -293,20 +293,16 @@ Public Class frmLockByHash
         btnXRemove.Enabled = checkedCount > 0
 
         If nodeCount > 0 Then
-            ' Select Case True with only a Case Else always runs its block.
-            Select Case True
-                Case Else
-                    btnxSelectAll.Enabled = True
+            btnxSelectAll.Enabled = True
 
-                    ' The Select All flag changes only when all or none are checked. With 3 nodes
-                    ' and 2 checked it keeps its previous state, so the next click toggles from
-                    ' that state.
-                    If checkedCount = nodeCount Then
-                        btnxSelectAll.Checked = True
-                    ElseIf checkedCount = 0 Then
-                        btnxSelectAll.Checked = False
-                    End If
-            End Select
+            ' The Select All flag changes only when all or none are checked. With 3 nodes
+            ' and 2 checked it keeps its previous state, so the next click toggles from
+            ' that state.
+            If checkedCount = nodeCount Then
+                btnxSelectAll.Checked = True
+            ElseIf checkedCount = 0 Then
+                btnxSelectAll.Checked = False
+            End If
         Else
             btnxSelectAll.Enabled = False
             btnxSelectAll.Checked = False
